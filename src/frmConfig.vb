@@ -321,7 +321,7 @@ Public Class frmConfig
         If sArray.Length > 1 Then
             For i = 0 To sArray.Length - 1
                 If sArray(i).ToUpperInvariant.StartsWith("CULTURE=") Then
-                    sCulture = sArray(i).Replace("CULTURE=", "")
+                    sCulture = sArray(i).Replace("CULTURE=", "").Trim()
                 End If
             Next
         End If
