@@ -47,8 +47,8 @@ Public Class RegLocalMachine
     End Property
 
     Public Sub RemovePassword()
+        Dim key As Microsoft.Win32.RegistryKey = Nothing
         Try
-            Dim key As Microsoft.Win32.RegistryKey = Nothing
             Dim sKey As String
             sKey = RegKeyTutorSettings
             key = Registry.LocalMachine.OpenSubKey(sKey, True)
@@ -66,6 +66,8 @@ Public Class RegLocalMachine
             LogException(se.Message, True)
         Catch ue As UnauthorizedAccessException
             LogException(ue.Message, True)
+        Finally
+            If (Not key Is Nothing) Then key.Close()
         End Try
     End Sub
 
@@ -144,6 +146,7 @@ Public Class RegLocalMachine
             Else
                 Call registryKey.SetValue(sValueName, Value)
                 RaiseEvent SettingSucceeded(sValueName)
+                WriteValue = True
             End If
         Catch ae As ArgumentNullException
             LogException(ae.Message, True)
@@ -158,8 +161,6 @@ Public Class RegLocalMachine
         Finally
             If (Not registryKey Is Nothing) Then registryKey.Close()
         End Try
-
-        WriteValue = True
     End Function
 
     Public Property InstalledProduct() As String

@@ -321,7 +321,7 @@ Public Class frmConfig
         If sArray.Length > 1 Then
             For i = 0 To sArray.Length - 1
                 If sArray(i).ToUpperInvariant.StartsWith("CULTURE=") Then
-                    sCulture = sArray(i).Replace("CULTURE=", "").Trim()
+                    sCulture = sArray(i).Substring("CULTURE=".Length).Trim()
                 End If
             Next
         End If
@@ -724,7 +724,7 @@ Public Class frmConfig
     ''' <remarks></remarks>
     Private Sub btnSaveServerAddress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveServerAddress.Click
 
-        m_oWaitProcess = StartProcess(SetClassroomExeName, String.Empty)
+        m_oWaitProcess = StartProcess(Application.StartupPath + Path.DirectorySeparatorChar + SetClassroomExeName, String.Empty)
 
         If Not m_oWaitProcess Is Nothing Then
             ' The button stays disabled only while a watchdog thread is waiting. If the watchdog

@@ -94,6 +94,23 @@ Public Class StudyConfigTests
         End Using
     End Sub
 
+    ' Gives the process the command line that a start with these arguments would have.
+    Private Declare Function mono_runtime_set_main_args Lib "__Internal" (ByVal iArgc As Integer, ByVal sArgv() As String) As Integer
+
+    <Fact>
+    Public Sub Start_CultureArgumentInLowerCaseBeforeAnother()
+        Dim sArgs = Environment.GetCommandLineArgs()
+        mono_runtime_set_main_args(3, {sArgs(0), "/culture=fi", "/ITEM=2"})
+        Try
+            Using frm = ShowConfig()
+                Assert.Equal("FI", frm.btnLang.Text)
+                Assert.Equal("Järjestelmä", frm.TabPage1.Text)
+            End Using
+        Finally
+            mono_runtime_set_main_args(sArgs.Length, sArgs)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ProductChoice_IsStoredAndEnablesTutorStart()
         Using frm = ShowConfig()
@@ -192,8 +209,8 @@ Public Class StudyConfigTests
 
     <Fact>
     Public Sub Classroom_ChangerThatCannotStartIsReported()
-        Dim sFolder = Environment.CurrentDirectory
-        Environment.CurrentDirectory = Path.GetTempPath()
+        Dim sChanger = Path.Combine(Application.StartupPath, "SetClassroom.exe")
+        File.Move(sChanger, sChanger & ".aside")
         Try
             Using frm = ShowConfig(1)
                 frm.btnSaveServerAddress.PerformClick()
@@ -203,7 +220,7 @@ Public Class StudyConfigTests
                 Assert.True(frm.btnSaveServerAddress.Enabled)
             End Using
         Finally
-            Environment.CurrentDirectory = sFolder
+            File.Move(sChanger & ".aside", sChanger)
         End Try
     End Sub
 
