@@ -49,9 +49,7 @@ Public Class RegLocalMachine
     Public Sub RemovePassword()
         Dim key As Microsoft.Win32.RegistryKey = Nothing
         Try
-            Dim sKey As String
-            sKey = RegKeyTutorSettings
-            key = Registry.LocalMachine.OpenSubKey(sKey, True)
+            key = Registry.LocalMachine.OpenSubKey(RegKeyTutorSettings, True)
             If (Not key Is Nothing) Then
                 key.DeleteValue(RegValuePassword)
                 RaiseEvent SettingSucceeded(RegValuePassword)
@@ -100,8 +98,8 @@ Public Class RegLocalMachine
             End If
         Catch ae As ArgumentNullException
             LogException(ae.Message)
-        Catch ArgumentException As ArgumentException
-            LogException(ArgumentException.Message)
+        Catch exArgument As ArgumentException
+            LogException(exArgument.Message)
         Catch ode As ObjectDisposedException
             LogException(ode.Message)
         Catch ue As UnauthorizedAccessException
@@ -119,9 +117,7 @@ Public Class RegLocalMachine
                                            ByVal iDefaultValue As Int32, _
                                            ByVal iMinValue As Int32, _
                                            ByVal iMaxValue As Int32) As Int32
-        Dim iReturnValue As Int32 = iDefaultValue
-
-        iReturnValue = CInt(ReadValueFromKey(sKey, sValueName, iDefaultValue))
+        Dim iReturnValue As Int32 = CInt(ReadValueFromKey(sKey, sValueName, iDefaultValue))
         If iReturnValue < iMinValue Or iReturnValue > iMaxValue Then
             LogException(sValueName & " in registry was out of range: " & iReturnValue.ToString() & " -> Default value used: " & iDefaultValue.ToString())
             iReturnValue = iDefaultValue
@@ -130,9 +126,7 @@ Public Class RegLocalMachine
     End Function
     Private Function WriteValueToTutorSettings(ByVal sValueName As String, _
                                                ByVal iValue As Int32) As Boolean
-        Dim sKey As String
-        sKey = SYNEVELCommon.SYNEVELCommonDefs.GetTutorRegistryRoot & "\Settings"
-        Return WriteValue(sKey, sValueName, iValue)
+        Return WriteValue(RegKeyTutorSettings, sValueName, iValue)
     End Function
     Private Function WriteValue(ByVal sKey As String, _
                                 ByVal sValueName As String, _
@@ -150,8 +144,8 @@ Public Class RegLocalMachine
             End If
         Catch ae As ArgumentNullException
             LogException(ae.Message, True)
-        Catch ArgumentException As ArgumentException
-            LogException(ArgumentException.Message, True)
+        Catch exArgument As ArgumentException
+            LogException(exArgument.Message, True)
         Catch ode As ObjectDisposedException
             LogException(ode.Message, True)
         Catch se As SecurityException
@@ -198,10 +192,7 @@ Public Class RegLocalMachine
 
     Public ReadOnly Property StudyServerPath() As String
         Get
-            Dim sKey As String = RegKeyAppPathStudyServer
-            Dim sValueName As String = RegValueStudyServerPath
-
-            Return CStr(ReadValueFromKey(sKey, sValueName, ""))
+            Return CStr(ReadValueFromKey(RegKeyAppPathStudyServer, RegValueStudyServerPath, ""))
         End Get
     End Property
 
