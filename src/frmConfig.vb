@@ -83,7 +83,7 @@ Public Class frmConfig
         '' License
         With Me.pnlLicense
             .Location = New Point(lstSystem.Left + lstSystem.Width + 20, lstSystem.Top)
-            .Size = New System.Drawing.Size((470), lstSystem.Height)
+            .Size = New System.Drawing.Size(470, lstSystem.Height)
         End With
         With Me.lblLicCaption
             .BackColor = Me.BackColor
@@ -311,9 +311,8 @@ Public Class frmConfig
         '' Read command line arguments
         ''
         sTmp = System.Environment.CommandLine.Replace( _
-            System.Char.ConvertFromUtf32(34), "")
+            ControlChars.Quote, "")
 
-        sCulture = ""
         ' Quotes are stripped first, then the line is split on "/", so "/CULTURE=fi" becomes the
         ' piece "CULTURE=fi". If several are given, the last one wins.
         sArray = sTmp.Split(New Char() {System.Char.ConvertFromUtf32(47)})
@@ -444,7 +443,7 @@ Public Class frmConfig
         ''
 
         sCmdLine = System.Environment.CommandLine.Replace( _
-            System.Char.ConvertFromUtf32(34), "")
+            ControlChars.Quote, "")
 
         sArray = sCmdLine.Split(New Char() {System.Char.ConvertFromUtf32(47)})
 
@@ -463,7 +462,7 @@ Public Class frmConfig
         ' Only tab 0 exists. Any other TAB value falls back to the first list item.
         If nTabIndex = 0 Then
             tabComponents.SelectTab(0)
-            lstSystem.SelectedIndex = CInt(nItemIndex)
+            lstSystem.SelectedIndex = nItemIndex
         Else
             tabComponents.SelectTab(0)
             lstSystem.SelectedIndex = 0
@@ -507,9 +506,7 @@ Public Class frmConfig
     Private Function StartProcess(ByVal sProcessName As String, ByVal sArgs As String) As System.Diagnostics.Process
 
         Try
-            Dim proc As System.Diagnostics.Process
-            proc = System.Diagnostics.Process.Start(sProcessName, sArgs)
-            Return proc
+            Return System.Diagnostics.Process.Start(sProcessName, sArgs)
         Catch ex As Win32Exception
             System.Diagnostics.Trace.WriteLine("StudyConfig: " + ex.Message)
             WriteStatus(LOCAL.GetString("STATUS_OPENPRG_FAILED", "Opening program failed.") + " " + ex.Message, True, True)
@@ -533,7 +530,7 @@ Public Class frmConfig
 
         ' Removes the quotes that may surround the stored service path, because FileInfo does not
         ' accept them.
-        sImagePath = sImagePath.Trim(New Char() {Chr(34)})
+        sImagePath = sImagePath.Trim(New Char() {ControlChars.Quote})
 
         Try
             Dim file As New FileInfo(sImagePath)
